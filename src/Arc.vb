@@ -580,7 +580,7 @@ Public Class Arc
     ''' </summary>
     Private Shared Function IsInsideFolder(baseDir As String, target As String) As Boolean
         Dim fullBase As String = System.IO.Path.GetFullPath(baseDir)
-        If Not fullBase.EndsWith("\") Then fullBase &= "\"
+        If Not fullBase.EndsWith(IO.Path.DirectorySeparatorChar) Then fullBase &= IO.Path.DirectorySeparatorChar
         Dim fullTarget As String = System.IO.Path.GetFullPath(target)
         Return fullTarget.Length > fullBase.Length AndAlso fullTarget.StartsWith(fullBase, StringComparison.OrdinalIgnoreCase)
     End Function
