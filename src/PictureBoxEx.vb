@@ -409,7 +409,7 @@ End Class
 
 Public Class CPDFInfo
 
-    Public Const ITEXTSHARPDLL As String = "itextsharp.dll"
+    Public Const ITEXTSHARPDLL As String = "iTextSharp.LGPLv2.Core.dll"
     Public Shared Function ExistsiTextSharp() As Boolean
         If IO.File.Exists(YenMark(GetAppPath()) & ITEXTSHARPDLL) Then Return True
         Dim msg As String
@@ -448,7 +448,7 @@ Public Class CPDFInfo
 
         Try
             ' Existing info entries are kept; only Title, Author and Subject are replaced.
-            Dim map As Hashtable = reader.Info
+            Dim map = reader.Info
             map("Title") = title
             map("Author") = author
             map("Subject") = subject

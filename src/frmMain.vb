@@ -26,7 +26,7 @@ Public Class frmMain
 
     Public AutoExec() As String = Nothing
 
-    Public Const ITEXTSHARPDLL = "itextsharp.dll"
+    Public Const ITEXTSHARPDLL = "iTextSharp.LGPLv2.Core.dll"
 
     Public Const DEFAULT_INI As String = "default.ini"
     Public Const DEFAULT_CATEGORY As String = "category.txt"
