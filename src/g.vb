@@ -86,6 +86,7 @@ Module g
                         f.LoadCategory(YenMark(GetAppPath) & "category.txt")
                     End If
                 End If
+                f.cmbCategory.Text = f.ini.DefaultCategory
                 ' -1 means no -m option was given, so the drop mode from the settings file is
                 ' used.
                 If vDropMode = -1 Then

@@ -25,7 +25,7 @@ Public Class CommandLineTests
         WriteIni()
         Dim dir As String = NewFolder()
         Dim ini As String = Path.Combine(dir, "mine.ini")
-        IO.File.WriteAllLines(ini, {"bProxy=True", "ProxyUrl=127.0.0.1", "ProxyPort=" & Port, "DefaultFilter=%t"})
+        IO.File.WriteAllLines(ini, {"bProxy=True", "ProxyUrl=127.0.0.1", "ProxyPort=" & Port, "DefaultFilter=%g - %t", "DefaultCategory=自作"})
         Dim cat As String = Path.Combine(dir, "mine.txt")
         IO.File.WriteAllLines(cat, {"自作"})
         Dim file As String = Path.Combine(dir, "4000000020.txt")
@@ -34,7 +34,7 @@ Public Class CommandLineTests
         Assert.Contains("ini=mine.ini", output)
         Assert.Contains("catgory=mine.txt", output)
         Assert.DoesNotContain("*Read error", output)
-        Assert.True(IO.File.Exists(Path.Combine(dir, "はじめての料理帖.txt")))
+        Assert.True(IO.File.Exists(Path.Combine(dir, "自作 - はじめての料理帖.txt")))
 
         output = RunExe("-b -ini """ & Path.Combine(dir, "none.ini") & """ -i """ & file & """")
         Assert.Contains("*Read error none.ini", output)
