@@ -39,76 +39,83 @@ Public Class CAmazon
         Dim oEnc As System.Text.Encoding
         Dim pr As WebProxy = Nothing
 
-        If ini.bProxy = True Then
-            pr = New WebProxy(ini.ProxyUrl + ":" + ini.ProxyPort)
-            pr.Credentials = New NetworkCredential(ini.ProxyID, ini.ProxyPW)
-        End If
-
-        Dim strHtml As String
-        'アクセスするURI
-        Dim uriGood As Uri = New Uri(New Uri(AmazonBaseURL), url)
-        'WebRequestの作成
-        Dim webreq As HttpWebRequest = WebRequest.Create(uriGood)
-        'メソッドをGETにする
-        webreq.Method = "GET"
-        'User-Agentを指定してあげる
-        webreq.UserAgent = "Mozilla/5.0 (Windows NT 5.1; rv:7.0.1) Gecko/20100101 Firefox/7.0.1"
-        webreq.Referer = RefererURL
-        ' A redirect answer is read as the page itself rather than followed. Its URI becomes the
-        ' next Referer.
-        webreq.AllowAutoRedirect = False
-        webreq.Proxy = pr
-        webreq.CookieContainer = New CookieContainer
-
-
-        If cHeaders <> "" Then
-            '「Set-Cookie」にCookieを追加するには、Headersのメソッドを使う
-            webreq.Headers.Add("Set-Cookie", cHeaders)
-            Dim cc As New CookieContainer()
-            ' クッキーを取り出す
-            Dim c As String() = cHeaders.Split(",")
-            For i As Integer = 0 To c.Length - 1
-                If c(i).Contains(";") Then
-                    c(i) = c(i).Substring(0, c(i).IndexOf(";"))
-                End If
-                'httpクライアントのCookieに追加
-                Try
-                    webreq.CookieContainer.SetCookies(uriGood, c(i))
-                Catch ex As Exception
-                End Try
-            Next
-        End If
-        'サーバーからの応答を受信するためのHttpWebResponseを取得
-        Dim webres As HttpWebResponse = CType(webreq.GetResponse(), HttpWebResponse)
-        RefererURL = webres.ResponseUri.AbsoluteUri
-
-        cHeaders = ""
-        For Each header As String In webres.Headers
-            If header = "Set-Cookie" Then
-                ' A multi-cookie Set-Cookie header comes back as one comma-joined string, which
-                ' the split above relies on.
-                cHeaders = webres.Headers.Get(header)
+        ' Any failure returns "" with the message in ErrMsg, as AmazonSerch does.
+        ErrMsg = ""
+        Try
+            If ini.bProxy = True Then
+                pr = New WebProxy(ini.ProxyUrl + ":" + ini.ProxyPort)
+                pr.Credentials = New NetworkCredential(ini.ProxyID, ini.ProxyPW)
             End If
-        Next
-        'サーバーから送信されたファイル形式（たぶん）
-        oEnc = System.Text.Encoding.GetEncoding(webres.CharacterSet)
+
+            Dim strHtml As String
+            'アクセスするURI
+            Dim uriGood As Uri = New Uri(New Uri(AmazonBaseURL), url)
+            'WebRequestの作成
+            Dim webreq As HttpWebRequest = WebRequest.Create(uriGood)
+            'メソッドをGETにする
+            webreq.Method = "GET"
+            'User-Agentを指定してあげる
+            webreq.UserAgent = "Mozilla/5.0 (Windows NT 5.1; rv:7.0.1) Gecko/20100101 Firefox/7.0.1"
+            webreq.Referer = RefererURL
+            ' A redirect answer is read as the page itself rather than followed. Its URI becomes the
+            ' next Referer.
+            webreq.AllowAutoRedirect = False
+            webreq.Proxy = pr
+            webreq.CookieContainer = New CookieContainer
 
 
-        '応答データを受信するためのStreamを取得
-        Dim resStream As Stream = webres.GetResponseStream()
-        '受信して表示
-        Dim sr As New StreamReader(resStream, oEnc)
-        strHtml = sr.ReadToEnd()
-        '後片付け
-        sr.Close()
-        resStream.Close()
+            If cHeaders <> "" Then
+                '「Set-Cookie」にCookieを追加するには、Headersのメソッドを使う
+                webreq.Headers.Add("Set-Cookie", cHeaders)
+                Dim cc As New CookieContainer()
+                ' クッキーを取り出す
+                Dim c As String() = cHeaders.Split(",")
+                For i As Integer = 0 To c.Length - 1
+                    If c(i).Contains(";") Then
+                        c(i) = c(i).Substring(0, c(i).IndexOf(";"))
+                    End If
+                    'httpクライアントのCookieに追加
+                    Try
+                        webreq.CookieContainer.SetCookies(uriGood, c(i))
+                    Catch ex As Exception
+                    End Try
+                Next
+            End If
+            'サーバーからの応答を受信するためのHttpWebResponseを取得
+            Dim webres As HttpWebResponse = CType(webreq.GetResponse(), HttpWebResponse)
+            RefererURL = webres.ResponseUri.AbsoluteUri
 
-        ' Comments are stripped before entities are decoded, so an escaped "&lt;!--" in page text
-        ' is never mistaken for a real comment and removed.
-        strHtml = TrimComment(strHtml)
-        strHtml = ChangeKigou(strHtml)
+            cHeaders = ""
+            For Each header As String In webres.Headers
+                If header = "Set-Cookie" Then
+                    ' A multi-cookie Set-Cookie header comes back as one comma-joined string, which
+                    ' the split above relies on.
+                    cHeaders = webres.Headers.Get(header)
+                End If
+            Next
+            'サーバーから送信されたファイル形式（たぶん）
+            oEnc = System.Text.Encoding.GetEncoding(webres.CharacterSet)
 
-        Return strHtml
+
+            '応答データを受信するためのStreamを取得
+            Dim resStream As Stream = webres.GetResponseStream()
+            '受信して表示
+            Dim sr As New StreamReader(resStream, oEnc)
+            strHtml = sr.ReadToEnd()
+            '後片付け
+            sr.Close()
+            resStream.Close()
+
+            ' Comments are stripped before entities are decoded, so an escaped "&lt;!--" in page text
+            ' is never mistaken for a real comment and removed.
+            strHtml = TrimComment(strHtml)
+            strHtml = ChangeKigou(strHtml)
+
+            Return strHtml
+        Catch ex As Exception
+            ErrMsg = ex.Message.ToString
+            Return ""
+        End Try
     End Function
 
     Public Shared Function ChangeKigou(ByVal html As String) As String
@@ -130,10 +137,10 @@ Public Class CAmazon
                 Case Is = ";".ToString
                     If bFlag Then
                         txt = txt + s
-                        If txt.Length > 5 AndAlso txt.Substring(1, 1) = "#" Then
-                            ' t is the text between "&#" and ";": "&#123;" gives 123 and
-                            ' "&#x3042;" gives "x3042", read as hex 3042. Only references longer
-                            ' than five characters take this branch.
+                        If txt.Length > 3 AndAlso txt.Substring(1, 1) = "#" Then
+                            ' t is the text between "&#" and ";": "&#39;" gives 39 and
+                            ' "&#x3042;" gives "x3042", read as hex 3042. "&#;" has no digits and
+                            ' stays as text.
                             Dim t As String = txt.Substring(2, txt.Length - 3)
                             If IsNumeric(t) Then
                                 Try
@@ -173,7 +180,7 @@ Public Class CAmazon
                         txt = ""
                         bFlag = False
                     Else
-                        sb.Append(txt)
+                        sb.Append(s)
                     End If
                 Case Else
                     If bFlag Then
@@ -374,6 +381,8 @@ Public Class CAmazon
             c(2) = c(3)
             c(3) = s
             If c(0) = "<" AndAlso c(1) = "!" AndAlso c(2) = "-" AndAlso c(3) = "-" Then
+                ' The character just before "<!--" leaves the window now and is still text.
+                If b = False AndAlso skipCount = 0 Then sb.Append(pc)
                 b = True
             ElseIf c(0) = "-" AndAlso c(1) = "-" AndAlso c(2) = ">" Then
                 b = False
@@ -538,8 +547,8 @@ Public Class CAmazon
 
                             imgtag.src = GetSubText(tagA, pos1 + 3)
                             imgtag.alt = GetSubText(tagA, pos2 + 3)
-                            imgtag.width = GetSubText(tagA, pos3 + 5)
-                            imgtag.height = GetSubText(tagA, pos4 + 6)
+                            imgtag.width = IIf(pos3 = 0, "", GetSubText(tagA, pos3 + 5))
+                            imgtag.height = IIf(pos4 = 0, "", GetSubText(tagA, pos4 + 6))
                             ' Placeholder title, replaced when a link follows this image.
                             imgtag.Title = "不明"
                             tags.Add(imgtag)
@@ -664,12 +673,14 @@ Public Class CAmazon
         Dim temp As String = Path.GetTempFileName()
         If Download(url, temp, ini) Then
             Try
-                ' The Bitmap keeps the file open for as long as it lives.
-                Dim bm As New Bitmap(temp)
+                ' Read through memory, so the temporary file can be deleted.
+                Dim bm As New Bitmap(New MemoryStream(File.ReadAllBytes(temp)))
+                File.Delete(temp)
                 Return bm
             Catch ex As Exception
             End Try
         End If
+        File.Delete(temp)
         ' Nothing means either the download failed or the file could not be read as an image.
         Return Nothing
     End Function
@@ -685,10 +696,9 @@ Public Class CAmazon
                 wr.Proxy = proxyObj
             End If
 
-            Dim res As HttpWebResponse = wr.GetResponse()
-            Dim fs As System.IO.FileStream = _
-            New System.IO.FileStream(temp, FileMode.Create, FileAccess.Write)
-            Dim st As System.IO.Stream = res.GetResponseStream()
+            ' Using closes both streams and the response when the loop throws as well.
+            Using res As HttpWebResponse = wr.GetResponse(), fs As System.IO.FileStream = _
+            New System.IO.FileStream(temp, FileMode.Create, FileAccess.Write), st As System.IO.Stream = res.GetResponseStream()
             Dim rSize As Integer
 
             Do
@@ -705,6 +715,7 @@ Public Class CAmazon
             fs.Close()
             st.Dispose()
             fs.Dispose()
+            End Using
         Catch ex As Exception
             ' Returns False with the message in ErrMsg.
             ErrMsg = ex.Message.ToString

@@ -7,7 +7,8 @@ Every page is made from the request and catalogue.json beside this file:
   /gp/search?field-keywords=K&index=...  results page of the items whose ISBN-10 or ISBN-13
                                          (digits) equals K or whose title contains K
   /dp/ASIN                               detail page; for an adult item without the cookie that
-                                         /gp/adult-confirm?asin=ASIN sets, the 18+ warning page
+                                         /gp/adult-confirm?asin=ASIN sets, the 18+ warning page;
+                                         404 for an item marked "gone" (listed, page removed)
 Usage: bookserver.py PORT
 """
 import html
@@ -82,7 +83,7 @@ class Handler(BaseHTTPRequestHandler):
         cookie = ""
         if url.path == "/gp/search":
             body = results_page(search(query.get("field-keywords", [""])[0]))
-        elif url.path.startswith("/dp/") and url.path[4:] in items:
+        elif url.path.startswith("/dp/") and url.path[4:] in items and not items[url.path[4:]].get("gone"):
             item = items[url.path[4:]]
             adult_ok = COOKIE in self.headers.get("Cookie", "")
             body = warning_page(item) if item["adult"] and not adult_ok else detail_page(item)

@@ -51,11 +51,22 @@ Public Class MainFormTests
             Assert.Contains("検索に一致する商品はありませんでした", f.TextBox1.Text)
             Assert.Equal("", f.txtTitle.Text)
 
+            ' Listed on the results page, but its detail page is gone.
+            Search(f, "9784000000048")
+            Assert.Contains("詳細データが不明でした", f.TextBox1.Text)
+            Assert.False(f.btnClipInfo.Enabled)
+
             f.ini.ProxyPort = CStr(FreePort())
             Dim msgs = Answering(Sub() Search(f, "4000000012"))
             Assert.Contains("Amazonへのアクセスに失敗しました", Assert.Single(msgs))
             Assert.False(f.btnClipInfo.Enabled)
         End Using
+    End Sub
+
+    <Fact>
+    Public Sub PageTextKeepsSemicolonsAndTextBesideCommentsAndDecodesShortReferences()
+        Assert.Equal("a;b 'c' <d>", CAmazon.ChangeKigou("a;b &#39;c&#39; &lt;d&gt;"))
+        Assert.Equal("<b>x</b>y<i>", CAmazon.TrimComment("<b>x</b><!-- c -->y<!--d--><i>"))
     End Sub
 
     <Fact>
