@@ -35,6 +35,7 @@ Partial Public Class CPDFdump_iTextSharp
             CPDFdump_iTextSharp_reader = New iTextSharp.text.pdf.PdfReader(file)
         Catch ex As Exception
             ' On an open failure the reader stays Nothing, so the next call retries the file.
+            ErrMsg = ex.Message
             Return Nothing
         End Try
 
@@ -101,14 +102,14 @@ Partial Public Class CPDFdump_iTextSharp
             Case 24
                 For y = 0 To Height - 1
                     For x = 0 To width - 1
-                        ' Source rows are width*3 bytes with no padding. Bytes are copied in
-                        ' order, so they land as blue, green, red.
+                        ' Source rows are width*3 bytes with no padding, red, green, blue; the
+                        ' bitmap holds each pixel as blue, green, red.
                         Dim ip As Integer = y * width * 3 + x * 3   'imgBuffから一次元の位置
                         If ip + 2 >= imgBuff.Length Then Exit For
                         Dim bp As Integer = y * iStride + x * 3   'bitmapから一次元の位置
-                        col(bp) = imgBuff(ip)
+                        col(bp) = imgBuff(ip + 2)
                         col(bp + 1) = imgBuff(ip + 1)
-                        col(bp + 2) = imgBuff(ip + 2)
+                        col(bp + 2) = imgBuff(ip)
                     Next
                 Next
             Case Else
@@ -154,6 +155,18 @@ Partial Public Class CPDFdump_iTextSharp
                         If loc >= 8 Then
                             loc = 0
                             imgindex += 1
+                        End If
+                        ' A row ends: the bitmap row is padded to iStride, and the source row to
+                        ' a whole byte.
+                        x += 1
+                        If x = width Then
+                            x = 0
+                            PX += 1
+                            i = PX * iStride
+                            If loc <> 0 Then
+                                loc = 0
+                                imgindex += 1
+                            End If
                         End If
                     End If
                 End While
@@ -270,7 +283,7 @@ Partial Public Class CPDFdump_iTextSharp
         Dim retSize As Integer
         retSize = buff.Length
         'mallocはCの系統でnewに相当するコマンドであります
-        Dim tiff() As Byte = New Byte(retSize + 175) {}
+        Dim tiff() As Byte = New Byte(retSize + 183) {}
         Dim cnt As Integer     'ポインタをカウント
 
         cnt = 0
@@ -312,6 +325,9 @@ Partial Public Class CPDFdump_iTextSharp
         cnt = cnt + 1
         tiff(cnt) = 0
         cnt = cnt + 1
+        ' A RATIONAL is two LONGs: the denominator 1 follows.
+        tiff(cnt) = 1
+        cnt = cnt + 4
 
         tempOffsetY = cnt
 
@@ -324,6 +340,8 @@ Partial Public Class CPDFdump_iTextSharp
         cnt = cnt + 1
         tiff(cnt) = 0
         cnt = cnt + 1
+        tiff(cnt) = 1
+        cnt = cnt + 4
         dataSize = cnt
 
         'NO of Directories in this table = 0x0D
@@ -437,12 +455,16 @@ Public Class CPDFInfo
         newfile = System.IO.Path.ChangeExtension(ReadFile, ".PDF.new")
         If IO.File.Exists(ReadFile) = False Then Return False
 
-        Dim reader As Object
+        Dim reader As Object = Nothing
         Dim Stamper As Object
+        Dim fs As System.IO.FileStream = Nothing
         Try
             reader = New iTextSharp.text.pdf.PdfReader(ReadFile)
-            Stamper = New iTextSharp.text.pdf.PdfStamper(reader, New System.IO.FileStream(newfile, System.IO.FileMode.Create))
+            fs = New System.IO.FileStream(newfile, System.IO.FileMode.Create)
+            Stamper = New iTextSharp.text.pdf.PdfStamper(reader, fs)
         Catch ex As Exception
+            If fs IsNot Nothing Then fs.Close()
+            If reader IsNot Nothing Then reader.Close()
             Return False
         End Try
 
@@ -460,11 +482,15 @@ Public Class CPDFInfo
                 reader.Close()
             Catch ex2 As Exception
             End Try
+            ' Closed already, so Finally leaves them.
+            Stamper = Nothing
             If System.IO.File.Exists(newfile) Then System.IO.File.Delete(newfile)
             Return False
         Finally
-            Stamper.Close()
-            reader.Close()
+            If Stamper IsNot Nothing Then
+                Stamper.Close()
+                reader.Close()
+            End If
         End Try
 
         If System.IO.File.Exists(newfile) Then

@@ -68,6 +68,21 @@ Public Class BarcodeTests
         Using img As Bitmap = CPDFdump_iTextSharp.GetImage(pdf, entry.szFileName, CInt(entry.dwOriginalSize), True, 0, Color.White)
             Assert.Equal(New Size(64, 48), img.Size)
         End Using
+
+        Assert.Null(CPDFdump_iTextSharp.LoadPDF(Path.Combine(NewFolder(), "none.pdf")))
+        Assert.NotEqual("", CPDFdump_iTextSharp.ErrMsg)
+    End Sub
+
+    <Fact>
+    Public Sub PdfPageSamplesKeepTheirColoursAndRows()
+        Using img As Bitmap = CPDFdump_iTextSharp.Bytes2Image({255, 0, 0}, 1, 1, 24)
+            Assert.Equal(Color.Red.ToArgb, img.GetPixel(0, 0).ToArgb)
+        End Using
+        ' 1 bit, 10 pixels a row, each row padded to 2 bytes: a black row, then a white one.
+        Using img As Bitmap = CPDFdump_iTextSharp.Bytes2Image({0, 0, 255, 192}, 10, 2, 1)
+            Assert.Equal({Color.Black.ToArgb, Color.Black.ToArgb, Color.White.ToArgb, Color.White.ToArgb},
+                         {img.GetPixel(0, 0).ToArgb, img.GetPixel(9, 0).ToArgb, img.GetPixel(0, 1).ToArgb, img.GetPixel(9, 1).ToArgb})
+        End Using
     End Sub
 
     <Fact>
