@@ -448,12 +448,12 @@ Public Class Arc
     ''' here, so the order is always GetArchiveMem first, then ExtractMem.
     ''' </summary>
     Protected Shared mutex_ExtractMem As New Threading.Mutex(False, "ExtractMem")
-    Public Shared Function ExtractMem(ArcMode As eArcMode, hWnd As IntPtr, szCmdLine As String, ByRef lpBuffer As Byte, dwSize As UInteger, lpTime As UInteger, lpwAttr As UInt16, lpdwWriteSize As UInteger) As Integer
+    Public Shared Function ExtractMem(ArcMode As eArcMode, hWnd As IntPtr, szCmdLine As String, ByRef lpBuffer As Byte, dwSize As UInteger, ByRef lpTime As UInteger, ByRef lpwAttr As UInt16, ByRef lpdwWriteSize As UInteger) As Integer
         Try
             mutex_ExtractMem.WaitOne()
             Return ExtractMem_Mutex(ArcMode, hWnd, szCmdLine, lpBuffer, dwSize, lpTime, lpwAttr, lpdwWriteSize)
         Catch ex As Exception
-            Return 0
+            Return -1
         Finally
             mutex_ExtractMem.ReleaseMutex()
         End Try
@@ -463,7 +463,7 @@ Public Class Arc
     ''' Modes without an in-memory extractor return -1, and so do exceptions from the DLL; callers
     ''' treat any nonzero result as failure.
     ''' </summary>
-    Protected Shared Function ExtractMem_Mutex(ArcMode As eArcMode, hWnd As IntPtr, szCmdLine As String, ByRef lpBuffer As Byte, dwSize As UInteger, lpTime As UInteger, lpwAttr As UInt16, lpdwWriteSize As UInteger) As Integer
+    Protected Shared Function ExtractMem_Mutex(ArcMode As eArcMode, hWnd As IntPtr, szCmdLine As String, ByRef lpBuffer As Byte, dwSize As UInteger, ByRef lpTime As UInteger, ByRef lpwAttr As UInt16, ByRef lpdwWriteSize As UInteger) As Integer
         Try
             Select Case ArcMode
                 Case eArcMode.Lha
@@ -492,7 +492,7 @@ Public Class Arc
     ''' <param name="lpTime">時刻</param>
     ''' <param name="lpwAttr">属性</param>
     ''' <param name="lpdwWriteSize">圧縮時のサイズ</param>
-    Public Shared Function CompressMem(ArcMode As eArcMode, hWnd As IntPtr, szCmdLine As String, ByRef lpBuffer As Byte, dwSize As UInteger, lpTime As UInteger, lpwAttr As UInt16, lpdwWriteSize As UInteger) As Integer
+    Public Shared Function CompressMem(ArcMode As eArcMode, hWnd As IntPtr, szCmdLine As String, ByRef lpBuffer As Byte, dwSize As UInteger, lpTime As UInteger, lpwAttr As UInt16, ByRef lpdwWriteSize As UInteger) As Integer
 
 
         Select Case ArcMode
@@ -515,7 +515,7 @@ Public Class Arc
     ''' Runs a full command line through the mode's DLL. Modes without a DLL return 0 without
     ''' running anything.
     ''' </summary>
-    Public Shared Function Melt(ArcMode As eArcMode, hwnd As IntPtr, szCmdLine As String, szOutput As String, dwSize As Integer) As Integer
+    Public Shared Function Melt(ArcMode As eArcMode, hwnd As IntPtr, szCmdLine As String, szOutput As StringBuilder, dwSize As Integer) As Integer
         Select Case ArcMode
             Case eArcMode.Lha
                 Return Unlha.at(hwnd, szCmdLine, szOutput, dwSize)
@@ -534,7 +534,7 @@ Public Class Arc
     ''' <summary>
     ''' ZIP compression goes through ZipJ.Zip. The other modes make the same calls as Melt.
     ''' </summary>
-    Public Shared Function Compress(ArcMode As eArcMode, hwnd As IntPtr, szCmdLine As String, szOutput As String, dwSize As Integer) As Integer
+    Public Shared Function Compress(ArcMode As eArcMode, hwnd As IntPtr, szCmdLine As String, szOutput As StringBuilder, dwSize As Integer) As Integer
         Select Case ArcMode
             Case eArcMode.Lha
                 Return Unlha.at(hwnd, szCmdLine, szOutput, dwSize)
@@ -555,7 +555,7 @@ Public Class Arc
         Dim zFiles() As String
     End Structure
 
-    Public Shared Function CompressEX(ArcMode As eArcMode, hwnd As IntPtr, szCmdLine As String, szOutput As String, dwSize As Integer) As Integer
+    Public Shared Function CompressEX(ArcMode As eArcMode, hwnd As IntPtr, szCmdLine As String, szOutput As StringBuilder, dwSize As Integer) As Integer
         Select Case ArcMode
             Case eArcMode.Lha
                 Return Unlha.at(hwnd, szCmdLine, szOutput, dwSize)

@@ -64,7 +64,7 @@ Public Class SevenZip
     ''' <param name="dwSize">バッファサイズ(0か256)</param>
     ''' <returns>正常終了:0</returns>
     <DllImport(Arc.SevenZip32, EntryPoint:="SevenZip", CallingConvention:=CallingConvention.StdCall, CharSet:=CharSet.Ansi)> _
-    Public Shared Function RunCommand(hwnd As IntPtr, szCmdLine As String, szOutput As String, dwSize As Integer) As Integer
+    Public Shared Function RunCommand(hwnd As IntPtr, szCmdLine As String, szOutput As System.Text.StringBuilder, dwSize As Integer) As Integer
 
     End Function
     ''' <summary>
@@ -77,7 +77,7 @@ Public Class SevenZip
     ''' <param name="lpwAttr">属性</param>
     ''' <param name="lpdwWriteSize">解凍結果の総ファイルサイズバイト数</param>
     <DllImport(Arc.SevenZip32, CallingConvention:=CallingConvention.StdCall, CharSet:=CharSet.Ansi)> _
-    Public Shared Function SevenZipExtractMem(hWnd As IntPtr, szCmdLine As String, ByRef lpBuffer As Byte, dwSize As UInteger, lpTime As UInteger, lpwAttr As UInt16, lpdwWriteSize As UInteger) As Integer
+    Public Shared Function SevenZipExtractMem(hWnd As IntPtr, szCmdLine As String, ByRef lpBuffer As Byte, dwSize As UInteger, ByRef lpTime As UInteger, ByRef lpwAttr As UInt16, ByRef lpdwWriteSize As UInteger) As Integer
 
     End Function
     ''' <summary>
@@ -90,7 +90,7 @@ Public Class SevenZip
     ''' <param name="lpwAttr">属性</param>
     ''' <param name="lpdwWriteSize">圧縮時のサイズ</param>
     <DllImport(Arc.SevenZip32, CallingConvention:=CallingConvention.StdCall, CharSet:=CharSet.Ansi)> _
-    Public Shared Function SevenZipCompressMem(hWnd As IntPtr, szCmdLine As String, ByRef lpBuffer As Byte, dwSize As UInteger, lpTime As UInteger, lpwAttr As UInt16, lpdwWriteSize As UInteger) As Integer
+    Public Shared Function SevenZipCompressMem(hWnd As IntPtr, szCmdLine As String, ByRef lpBuffer As Byte, dwSize As UInteger, lpTime As UInteger, lpwAttr As UInt16, ByRef lpdwWriteSize As UInteger) As Integer
 
     End Function
 

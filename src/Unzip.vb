@@ -63,7 +63,7 @@ Public Class Unzip
     ''' <param name="dwSize">バッファサイズ(0か256)</param>
     ''' <returns>正常終了:0</returns>
     <DllImport(Arc.UnZip32, CallingConvention:=CallingConvention.StdCall, CharSet:=CharSet.Ansi)> _
-    Public Shared Function UnZip(hwnd As IntPtr, szCmdLine As String, szOutput As String, dwSize As Integer) As Integer
+    Public Shared Function UnZip(hwnd As IntPtr, szCmdLine As String, szOutput As System.Text.StringBuilder, dwSize As Integer) As Integer
 
     End Function
     ''' <summary>
@@ -76,7 +76,7 @@ Public Class Unzip
     ''' <param name="lpwAttr">属性</param>
     ''' <param name="lpdwWriteSize">解凍結果の総ファイルサイズバイト数</param>
     <DllImport(Arc.UnZip32, CallingConvention:=CallingConvention.StdCall, CharSet:=CharSet.Ansi)> _
-    Public Shared Function UnZipExtractMem(hWnd As IntPtr, szCmdLine As String, ByRef lpBuffer As Byte, dwSize As UInteger, lpTime As UInteger, lpwAttr As UInt16, lpdwWriteSize As UInteger) As Integer
+    Public Shared Function UnZipExtractMem(hWnd As IntPtr, szCmdLine As String, ByRef lpBuffer As Byte, dwSize As UInteger, ByRef lpTime As UInteger, ByRef lpwAttr As UInt16, ByRef lpdwWriteSize As UInteger) As Integer
 
     End Function
     ''' <summary>
@@ -89,7 +89,7 @@ Public Class Unzip
     ''' <param name="lpwAttr">属性</param>
     ''' <param name="lpdwWriteSize">圧縮時のサイズ</param>
     <DllImport(Arc.UnZip32, CallingConvention:=CallingConvention.StdCall, CharSet:=CharSet.Ansi)> _
-    Public Shared Function UnzipCompressMem(hWnd As IntPtr, szCmdLine As String, ByRef lpBuffer As Byte, dwSize As UInteger, lpTime As UInteger, lpwAttr As UInt16, lpdwWriteSize As UInteger) As Integer
+    Public Shared Function UnzipCompressMem(hWnd As IntPtr, szCmdLine As String, ByRef lpBuffer As Byte, dwSize As UInteger, lpTime As UInteger, lpwAttr As UInt16, ByRef lpdwWriteSize As UInteger) As Integer
 
     End Function
 

@@ -13,7 +13,7 @@ Public Class ZipJ
     ''' <param name="dwSize">バッファサイズ(0か256)</param>
     ''' <returns>正常終了:0</returns>
     <DllImport(Arc.Zip32J, EntryPoint:="Zip", CallingConvention:=CallingConvention.StdCall, CharSet:=CharSet.Ansi)> _
-    Public Shared Function Zip(hwnd As IntPtr, szCmdLine As String, szOutput As String, dwSize As Integer) As Integer
+    Public Shared Function Zip(hwnd As IntPtr, szCmdLine As String, szOutput As System.Text.StringBuilder, dwSize As Integer) As Integer
 
     End Function
 

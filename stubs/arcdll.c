@@ -217,8 +217,10 @@ static unsigned short find_first(int harc, const char *wild, INDIVIDUALINFO *inf
     return find_next(harc, info);
 }
 
-/* Command line: switches, "archive" "entry". The entry's bytes go into buf, at most size. */
-static int extract_mem(const char *cmd, unsigned char *buf, uint32_t size)
+/* Command line: switches, "archive" "entry". The entry's bytes go into buf, at most size; the
+ * entry's time, its attribute (1, read-only, when no one may write it) and the bytes written go
+ * to the pointers that are not NULL. */
+static int extract_mem(const char *cmd, unsigned char *buf, uint32_t size, uint32_t *time, uint16_t *attr, uint32_t *written)
 {
     char args[2][4096];
     if (command_args(cmd, args, 2) < 2) return 1;
@@ -227,6 +229,9 @@ static int extract_mem(const char *cmd, unsigned char *buf, uint32_t size)
     if (!a) return 1;
     la_ssize_t total = 0, got;
     while ((uint32_t)total < size && (got = archive_read_data(a, buf + total, size - total)) > 0) total += got;
+    if (time) *time = (uint32_t)archive_entry_mtime(e);
+    if (attr) *attr = (archive_entry_perm(e) & 0222) ? 0 : 1;
+    if (written) *written = (uint32_t)total;
     archive_read_free(a);
     return total < 0 ? 1 : 0;
 }
@@ -271,14 +276,14 @@ ARCHIVER(UnZip)
 ARCHIVER(SevenZip)
 ARCHIVER(Unrar)
 
-int UnlhaExtractMem(void *hwnd, const char *cmd, unsigned char *buf, uint32_t size, uint32_t time, uint16_t attr, uint32_t written)
+int UnlhaExtractMem(void *hwnd, const char *cmd, unsigned char *buf, uint32_t size, uint32_t *time, uint16_t *attr, uint32_t *written)
 {
-    return extract_mem(cmd, buf, size);
+    return extract_mem(cmd, buf, size, time, attr, written);
 }
 
-int UnZipExtractMem(void *hwnd, const char *cmd, unsigned char *buf, uint32_t size, uint32_t time, uint16_t attr, uint32_t written)
+int UnZipExtractMem(void *hwnd, const char *cmd, unsigned char *buf, uint32_t size, uint32_t *time, uint16_t *attr, uint32_t *written)
 {
-    return extract_mem(cmd, buf, size);
+    return extract_mem(cmd, buf, size, time, attr, written);
 }
 
 int SevenZip(void *hwnd, const char *cmd, char *output, int size)

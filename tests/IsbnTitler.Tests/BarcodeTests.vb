@@ -27,6 +27,12 @@ Public Class BarcodeTests
                 Assert.Equal("星の航海 第03巻 (ソラ・コミックス)", f.txtTitle.Text)
             End Using
         Next
+
+        ' The archive DLL gives back the entry's size through its pointer.
+        Dim size As Long = New FileInfo(Path.Combine(images, "p1.png")).Length
+        Dim data(CInt(size) - 1) As Byte, time As UInteger, attr As UShort, written As UInteger
+        Assert.Equal(0, Arc.ExtractMem(Arc.eArcMode.Zip, IntPtr.Zero, "--i """ & Path.Combine(dir, "book.zip") & """ ""sub/p1.png""", data(0), CUInt(size), time, attr, written))
+        Assert.Equal(CUInt(size), written)
     End Sub
 
     <Fact>
