@@ -289,7 +289,13 @@ Public Class frmMain
             Dim sTitle As String = IO.Path.GetFileNameWithoutExtension(sWrite)
             txtIsbn.Text = sTitle
             txtCCode.Text = ""
-            If AmazonSerch(sTitle) Then
+            Dim bFound As Boolean = False
+            Try
+                bFound = AmazonSerch(sTitle)
+            Catch ex As Exception
+                ' A lookup that throws counts as a failed one, so every line is still written.
+            End Try
+            If bFound Then
                 Dim sData As String = GetFilter(sfmt)
                 w.WriteLine(sData)
             Else
@@ -1941,13 +1947,13 @@ NOT_KAKKO:
             Dim iStart As Integer = 0
             ' Each pass reads at most BarcodeMaxLimit rows from one end, and the second pass
             ' starts from the other end. With 100 rows, a limit of 5 and no reverse setting, rows
-            ' 0 to 4 are read, then rows 99 down to 94.
+            ' 0 to 4 are read, then rows 99 down to 95.
             Dim iEnd As Integer = Math.Min(gridDir.RowCount - 1, ini.BarcodeMaxLimit - 1)
             Dim iStep As Integer = 1
 
             If (ini.bBarcodeReverse Xor IIf(bRevOrder = 0, False, True)) Then
                 iStart = gridDir.RowCount - 1
-                iEnd = Math.Max(0, gridDir.RowCount - ini.BarcodeMaxLimit - 1)
+                iEnd = Math.Max(0, gridDir.RowCount - ini.BarcodeMaxLimit)
                 iStep = -1
             End If
             For i As Integer = iStart To iEnd Step iStep
@@ -1983,6 +1989,7 @@ NOT_KAKKO:
                     huga.Dispose()
                 Catch ex As Exception
                 End Try
+                ReadImageBmp.Dispose()
 
                 Try
                     GetZbarimg(tempfile, isbn, ccode)
@@ -2070,9 +2077,14 @@ NOT_KAKKO:
                 ElseIf Strings.LCase(Path.GetExtension(rFilename)) = ".pgm" Or Strings.LCase(Path.GetExtension(rFilename)) = ".ppm" Then
                     Exit Function
                 Else
-                    Dim ImageFS As New FileStream(YenMark(OpenPath) & rFilename, IO.FileMode.Open, FileAccess.Read)
-                    ret = Image.FromStream(ImageFS)
-                    ImageFS.Dispose()
+                    ' The image is copied off the stream, which closes here; an unreadable file
+                    ' gives Nothing.
+                    Try
+                        Using ImageFS As New FileStream(YenMark(OpenPath) & rFilename, IO.FileMode.Open, FileAccess.Read), img As Image = Image.FromStream(ImageFS)
+                            ret = New Bitmap(img)
+                        End Using
+                    Catch ex As Exception
+                    End Try
                 End If
             Case eFileMode.PDF
                 ' For a PDF, only entries whose name starts with "I" are read.
@@ -2101,7 +2113,9 @@ NOT_KAKKO:
 
                 Try
                     Dim img_ms As New System.IO.MemoryStream(arcdata)
-                    ret = Image.FromStream(img_ms)
+                    Using img As Image = Image.FromStream(img_ms)
+                        ret = New Bitmap(img)
+                    End Using
                     img_ms.Close()
                     img_ms.Dispose()
                 Catch ex As Exception

@@ -32,17 +32,17 @@ Module g
                     vDropMode = 0
                 Case "-m1"
                     vDropMode = 1
-                ' -i, -ini and -cat take the following argument as their value, so each must be
-                ' followed by one.
+                ' -i, -ini and -cat take the following argument as their value; at the end of the
+                ' line they keep the value they had.
                 Case "-i"
                     i += 1
-                    sInput = args(i)
+                    If i < args.Length Then sInput = args(i)
                 Case "-ini"
                     i += 1
-                    sIniFilename = args(i)
+                    If i < args.Length Then sIniFilename = args(i)
                 Case "-cat"
                     i += 1
-                    sCatFilename = args(i)
+                    If i < args.Length Then sCatFilename = args(i)
             End Select
         Next i
 

@@ -21,6 +21,9 @@ Public Class BarcodeTests
         WritePdf(Path.Combine(dir, "book.pdf"), Nothing, JpegOf(Path.Combine(images, "sub", "p1.png")))
         File.Move(Path.Combine(images, "sub", "p1.png"), Path.Combine(images, "p1.png"))
 
+        ' An unreadable image in the folder is passed over.
+        File.WriteAllText(Path.Combine(images, "a.jpg"), "not an image")
+
         For Each container As String In {"book", "book.zip", "book.lzh", "book.rar", "book.7z", "book.pdf"}
             Using f As frmMain = DropOnBarcodeArea(Path.Combine(dir, container))
                 Assert.Equal("9784000000017", f.txtIsbn.Text)
