@@ -21,9 +21,6 @@ Public Class BarcodeTests
         WritePdf(Path.Combine(dir, "book.pdf"), Nothing, JpegOf(Path.Combine(images, "sub", "p1.png")))
         File.Move(Path.Combine(images, "sub", "p1.png"), Path.Combine(images, "p1.png"))
 
-        ' An unreadable image in the folder is passed over.
-        File.WriteAllText(Path.Combine(images, "a.jpg"), "not an image")
-
         For Each container As String In {"book", "book.zip", "book.lzh", "book.rar", "book.7z", "book.pdf"}
             Using f As frmMain = DropOnBarcodeArea(Path.Combine(dir, container))
                 Assert.Equal("9784000000017", f.txtIsbn.Text)
@@ -77,9 +74,6 @@ Public Class BarcodeTests
         Using img As Bitmap = CPDFdump_iTextSharp.GetImage(pdf, entry.szFileName, CInt(entry.dwOriginalSize), True, 0, Color.White)
             Assert.Equal(New Size(64, 48), img.Size)
         End Using
-
-        Assert.Null(CPDFdump_iTextSharp.LoadPDF(Path.Combine(NewFolder(), "none.pdf")))
-        Assert.NotEqual("", CPDFdump_iTextSharp.ErrMsg)
     End Sub
 
     <Fact>

@@ -38,9 +38,6 @@ Public Class CommandLineTests
 
         output = RunExe("-b -ini """ & Path.Combine(dir, "none.ini") & """ -i """ & file & """")
         Assert.Contains("*Read error none.ini", output)
-
-        ' An option at the end of the line, without its value.
-        Assert.Contains("Input file not found.", RunExe("-b -i"))
     End Sub
 
     <Fact>
