@@ -80,7 +80,7 @@ Public Class Cini
     ''' are ignored.
     ''' </summary>
     Private Function LoadINI(ByRef fn As IO.StreamReader) As Boolean
-        Dim README_TXT_Mode As Boolean = True
+        Dim bFirstOkikae As Boolean = True
         Dim buf As String
         Dim pos As Integer
         While Not fn.EndOfStream
@@ -166,7 +166,7 @@ Public Class Cini
                                 ' The first Okikae line drops the built-in pairs and later lines
                                 ' append. A file's pairs replace the defaults, and a file with no
                                 ' Okikae line keeps them.
-                                If README_TXT_Mode = True Then Me.Okikae.Clear() : README_TXT_Mode = False
+                                If bFirstOkikae = True Then Me.Okikae.Clear() : bFirstOkikae = False
                                 ' Only the first two comma parts are used: "Okikae=a,b,c" gives
                                 ' key a and value b. A key or value containing a comma cannot be
                                 ' stored.
