@@ -47,8 +47,8 @@ Public Class Arc
     ''' A one-entry cache holding the list of the last archive listed. It is keyed only by the path;
     ''' neither the mode nor the file contents are part of the key.
     ''' </summary>
-    Private Shared ChachArchiveList As ArrayList
-    Private Shared ChachArcFile As String = ""
+    Private Shared CacheArchiveList As ArrayList
+    Private Shared CacheArcFile As String = ""
 
     ''' <summary>
     ''' The DLL FindFirst/FindNext calls fill this in place, so field order and the fixed sizes must
@@ -85,19 +85,19 @@ Public Class Arc
 
         ' A repeat call for the same path returns the same ArrayList instance without reopening
         ' the archive.
-        If ChachArchiveList IsNot Nothing AndAlso ChachArcFile = arcFile Then
-            Return ChachArchiveList
+        If CacheArchiveList IsNot Nothing AndAlso CacheArcFile = arcFile Then
+            Return CacheArchiveList
         End If
-        ' Every failure path clears ChachArcFile, so this fresh, possibly partly filled list is
+        ' Every failure path clears CacheArcFile, so this fresh, possibly partly filled list is
         ' never returned as a cache hit.
-        ChachArchiveList = New ArrayList
+        CacheArchiveList = New ArrayList
         Dim harc As Integer
         Try
             ' Handles are kept as Integer. CInt throws if the IntPtr does not fit, and that
             ' exception is reported below as a DLL failure.
             harc = CInt(OpenArchive(arcMode, hWnd, arcFile, 0))
         Catch ex As Exception
-            ChachArcFile = ""
+            CacheArcFile = ""
             If g.EN Then
                 Return "Failed to call DLL." & vbCrLf & ex.ToString
             Else
@@ -112,7 +112,7 @@ Public Class Arc
             If arcMode = eArcMode.PDF Then
                 err &= vbCrLf & CPDFdump_iTextSharp.ErrMsg
             End If
-            ChachArcFile = ""
+            CacheArcFile = ""
             Return err
         End If
 
@@ -121,16 +121,16 @@ Public Class Arc
         ' 0 means an entry was found. The first nonzero result ends the listing.
         If FindFirst(arcMode, harc, "*.*", ind) = 0 Then
             Do
-                ChachArchiveList.Add(ind)
+                CacheArchiveList.Add(ind)
                 ' A fresh structure for each entry, so fields from the previous entry cannot show
                 ' through if the next call fills fewer of them.
                 ind = New INDIVIDUALINFO
             Loop While FindNext(arcMode, harc, ind) = 0
         End If
 
-        ChachArcFile = arcFile
+        CacheArcFile = arcFile
         CloseArchive(arcMode, harc)
-        Return ChachArchiveList
+        Return CacheArchiveList
     End Function
     ''' <summary>
     ''' A named mutex is system-wide, so extractions are serialized across every process using this
@@ -518,7 +518,7 @@ Public Class Arc
     Public Shared Function Melt(ArcMode As eArcMode, hwnd As IntPtr, szCmdLine As String, szOutput As StringBuilder, dwSize As Integer) As Integer
         Select Case ArcMode
             Case eArcMode.Lha
-                Return Unlha.at(hwnd, szCmdLine, szOutput, dwSize)
+                Return Unlha.RunCommand(hwnd, szCmdLine, szOutput, dwSize)
             Case eArcMode.Zip
                 Return Unzip.UnZip(hwnd, szCmdLine, szOutput, dwSize)
 
@@ -537,7 +537,7 @@ Public Class Arc
     Public Shared Function Compress(ArcMode As eArcMode, hwnd As IntPtr, szCmdLine As String, szOutput As StringBuilder, dwSize As Integer) As Integer
         Select Case ArcMode
             Case eArcMode.Lha
-                Return Unlha.at(hwnd, szCmdLine, szOutput, dwSize)
+                Return Unlha.RunCommand(hwnd, szCmdLine, szOutput, dwSize)
 
             Case eArcMode.Zip
                 Return ZipJ.Zip(hwnd, szCmdLine, szOutput, dwSize)
@@ -558,7 +558,7 @@ Public Class Arc
     Public Shared Function CompressEX(ArcMode As eArcMode, hwnd As IntPtr, szCmdLine As String, szOutput As StringBuilder, dwSize As Integer) As Integer
         Select Case ArcMode
             Case eArcMode.Lha
-                Return Unlha.at(hwnd, szCmdLine, szOutput, dwSize)
+                Return Unlha.RunCommand(hwnd, szCmdLine, szOutput, dwSize)
 
             Case eArcMode.Zip
 

@@ -64,7 +64,7 @@ Public Class Unlha
     ''' <param name="dwSize">バッファサイズ(0か256)</param>
     ''' <returns>正常終了:0</returns>
     <DllImport(Arc.UnLha32, EntryPoint:="Unlha", CallingConvention:=CallingConvention.StdCall, CharSet:=CharSet.Ansi)> _
-    Public Shared Function at(hwnd As IntPtr, szCmdLine As String, szOutput As System.Text.StringBuilder, dwSize As Integer) As Integer
+    Public Shared Function RunCommand(hwnd As IntPtr, szCmdLine As String, szOutput As System.Text.StringBuilder, dwSize As Integer) As Integer
 
     End Function
     ''' <summary>
