@@ -56,7 +56,7 @@ Public Class frmMain
 
     Public Shared bDocumentCompleted As Boolean = False
 
-    Private Sub Form1_Load(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles MyBase.Load
+    Private Sub frmMain_Load(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles MyBase.Load
         '//最初に隠すとvisualStudioで実行時に変な枠が出る
         gridDir.Left = Me.Width * 2
         GroupBox1.AllowDrop = True
@@ -113,7 +113,7 @@ Public Class frmMain
         End If
     End Sub
 
-    Private Sub Form1_FormClosed(ByVal sender As Object, ByVal e As System.Windows.Forms.FormClosedEventArgs) Handles MyBase.FormClosed
+    Private Sub frmMain_FormClosed(ByVal sender As Object, ByVal e As System.Windows.Forms.FormClosedEventArgs) Handles MyBase.FormClosed
         ' Saves the screen choices. This is not reached when timAutoExec ends the program with
         ' End.
         ini.DefaultCategory = cmbCategory.Text
@@ -1966,27 +1966,26 @@ NOT_KAKKO:
                 '/*** いったんファイルに保存してから判定
                 Dim tempfile As String = YenMark(Path.GetTempPath) & "isbn_titler_temp.jpg"
                 Try
-                    Dim sr1 As System.Drawing.Rectangle
-                    Dim sr2 As System.Drawing.Rectangle
-                    sr1 = New System.Drawing.Rectangle(0, 0, ReadImageBmp.Width, ReadImageBmp.Height)
-                    sr2 = New System.Drawing.Rectangle(0, 0, ReadImageBmp.Width, ReadImageBmp.Height)
+                    Dim srcRect As System.Drawing.Rectangle
+                    Dim destRect As System.Drawing.Rectangle
+                    srcRect = New System.Drawing.Rectangle(0, 0, ReadImageBmp.Width, ReadImageBmp.Height)
+                    destRect = New System.Drawing.Rectangle(0, 0, ReadImageBmp.Width, ReadImageBmp.Height)
                     ' Images taller than PRE_RESIZE are scaled to that height, keeping their
-                    ' proportions, so 2000×30000 becomes 1000×15000. The literal 15000 must match
-                    ' PRE_RESIZE.
-                    If sr1.Height > PRE_RESIZE Then
-                        Dim bairitsu As Single = 15000 / sr1.Height
-                        sr2 = New System.Drawing.Rectangle(0, 0, (sr1.Width * bairitsu), PRE_RESIZE)
+                    ' proportions, so 2000×30000 becomes 1000×15000.
+                    If srcRect.Height > PRE_RESIZE Then
+                        Dim bairitsu As Single = PRE_RESIZE / srcRect.Height
+                        destRect = New System.Drawing.Rectangle(0, 0, (srcRect.Width * bairitsu), PRE_RESIZE)
                     End If
 
                     ' Drawing into a new 24-bit bitmap converts any source pixel format, including
                     ' indexed or alpha formats, to RGB before the JPEG save.
-                    Dim huga As New Bitmap(sr2.Width, sr2.Height, Imaging.PixelFormat.Format24bppRgb)
-                    Dim g As System.Drawing.Graphics = Graphics.FromImage(huga)
-                    g.DrawImage(ReadImageBmp, sr2, sr1, GraphicsUnit.Pixel)
+                    Dim rgbBmp As New Bitmap(destRect.Width, destRect.Height, Imaging.PixelFormat.Format24bppRgb)
+                    Dim g As System.Drawing.Graphics = Graphics.FromImage(rgbBmp)
+                    g.DrawImage(ReadImageBmp, destRect, srcRect, GraphicsUnit.Pixel)
                     g.Dispose()
 
-                    CImageConv.SaveImage(tempfile, huga, CImageConv.eMime.JPEG, 80, 24, CImageConv.eディザ.ディザなし)
-                    huga.Dispose()
+                    CImageConv.SaveImage(tempfile, rgbBmp, CImageConv.eMime.JPEG, 80, 24, CImageConv.eディザ.ディザなし)
+                    rgbBmp.Dispose()
                 Catch ex As Exception
                 End Try
                 ReadImageBmp.Dispose()
