@@ -31,7 +31,7 @@ Public Class CAmazon
             Dim url As String = String.Format(AmazonSearchURL, HttpUtility.UrlEncode(Title), HttpUtility.UrlEncode(category))
             Return HttpAccess(url, ini)
         Catch ex As Exception
-            ErrMsg = ex.Message.ToString
+            ErrMsg = ex.Message
             Return ""
         End Try
     End Function
@@ -67,7 +67,6 @@ Public Class CAmazon
             If cHeaders <> "" Then
                 '「Set-Cookie」にCookieを追加するには、Headersのメソッドを使う
                 webreq.Headers.Add("Set-Cookie", cHeaders)
-                Dim cc As New CookieContainer()
                 ' クッキーを取り出す
                 Dim c As String() = cHeaders.Split(",")
                 For i As Integer = 0 To c.Length - 1
@@ -113,7 +112,7 @@ Public Class CAmazon
 
             Return strHtml
         Catch ex As Exception
-            ErrMsg = ex.Message.ToString
+            ErrMsg = ex.Message
             Return ""
         End Try
     End Function
@@ -126,7 +125,7 @@ Public Class CAmazon
         bFlag = False
         For Each s In html
             Select Case s
-                Case Is = "&".ToString
+                Case Is = "&"
                     If bFlag Then
                         ' A second "&" before any ";" flushes the pending text undecoded and
                         ' starts a new reference.
@@ -134,7 +133,7 @@ Public Class CAmazon
                     End If
                     bFlag = True
                     txt = s
-                Case Is = ";".ToString
+                Case Is = ";"
                     If bFlag Then
                         txt = txt + s
                         If txt.Length > 3 AndAlso txt.Substring(1, 1) = "#" Then
@@ -163,15 +162,15 @@ Public Class CAmazon
                             End If
                         Else
                             Select Case txt
-                                Case Is = "&lt;".ToString
+                                Case Is = "&lt;"
                                     sb.Append("<")
-                                Case Is = "&gt;".ToString
+                                Case Is = "&gt;"
                                     sb.Append(">")
-                                Case Is = "&amp;".ToString
+                                Case Is = "&amp;"
                                     sb.Append("&")
-                                Case Is = "&quot;".ToString
+                                Case Is = "&quot;"
                                     sb.Append("""")
-                                Case Is = "&nbsp;".ToString
+                                Case Is = "&nbsp;"
                                     sb.Append(" ")
                                 Case Else
                                     sb.Append(txt)
@@ -208,7 +207,7 @@ Public Class CAmazon
             Return HttpAccessAsync(url, ini)
 
         Catch ex As Exception
-            ErrMsg = ex.Message.ToString
+            ErrMsg = ex.Message
             Return False
         End Try
     End Function
@@ -235,7 +234,6 @@ Public Class CAmazon
         If cHeaders <> "" Then
             '「Set-Cookie」にCookieを追加するには、Headersのメソッドを使う
             webreq.Headers.Add("Set-Cookie", cHeaders)
-            Dim cc As New CookieContainer()
             ' クッキーを取り出す
             Dim c As String() = cHeaders.Split(",")
             For i As Integer = 0 To c.Length - 1
@@ -262,7 +260,7 @@ Public Class CAmazon
         'サーバーから送信されたファイル形式（たぶん）
         requestEncoding = System.Text.Encoding.GetEncoding(webres.CharacterSet)
         'サーバーから応答があった時に、呼ばれるイベントを設定する
-        Dim ar As IAsyncResult = webreq.BeginGetResponse(New AsyncCallback(AddressOf ResponseCallback), webreq)
+        webreq.BeginGetResponse(New AsyncCallback(AddressOf ResponseCallback), webreq)
         Return True
     End Function
 
@@ -285,7 +283,7 @@ Public Class CAmazon
         ' データ保存用の配列を作成する
         bufferData = New Byte(1024) {}
         ' データをすべて受信するメソッドの呼び出し
-        Dim result As IAsyncResult = httpStream.BeginRead(bufferData, 0, bufferData.Length, New AsyncCallback(AddressOf Me.ReadCallback), httpStream)
+        httpStream.BeginRead(bufferData, 0, bufferData.Length, New AsyncCallback(AddressOf Me.ReadCallback), httpStream)
     End Sub
 
     Private Sub ReadCallback(ByVal ar As IAsyncResult)
@@ -298,7 +296,7 @@ Public Class CAmazon
             ' 読み込んだ分のデータをMemoryStreamに書き込む
             requestData.Write(bufferData, 0, readData)
             ' データをすべて受信するメソッドの再呼び出し
-            Dim result As IAsyncResult = stream.BeginRead(bufferData, 0, bufferData.Length, New AsyncCallback(AddressOf Me.ReadCallback), stream)
+            stream.BeginRead(bufferData, 0, bufferData.Length, New AsyncCallback(AddressOf Me.ReadCallback), stream)
             Return
         End If
 
@@ -505,24 +503,24 @@ Public Class CAmazon
         Dim flagA As Boolean = False
         Dim flagTitle As Boolean = False
         Dim tagA As String = ""
-        Dim tagTtile As String = ""
+        Dim tagTitle As String = ""
 
         For Each s As String In html
             Select Case s
                 Case Is = "<"
                     flagA = True
                     tagA += "<"
-                    If flagTitle And tagTtile <> "" Then
-                        tagTtile = Trim(tagTtile)
-                        If tagTtile <> "" And tags.Count > 0 Then
+                    If flagTitle And tagTitle <> "" Then
+                        tagTitle = Trim(tagTitle)
+                        If tagTitle <> "" And tags.Count > 0 Then
                             ' ArrayList holds a boxed copy of the structure, so the entry is
                             ' copied out, changed and written back; changing s1 alone would leave
                             ' the list unchanged.
                             Dim s1 As sImgAlt = tags(tags.Count - 1)
-                            s1.Title = tagTtile
+                            s1.Title = tagTitle
                             tags(tags.Count - 1) = s1
                         End If
-                        tagTtile = ""
+                        tagTitle = ""
                         flagTitle = False
                     End If
 
@@ -563,7 +561,7 @@ Public Class CAmazon
                     If flagA Then
                         tagA += s
                     ElseIf flagTitle Then
-                        tagTtile += s
+                        tagTitle += s
                     End If
             End Select
         Next
@@ -699,26 +697,21 @@ Public Class CAmazon
             ' Using closes both streams and the response when the loop throws as well.
             Using res As HttpWebResponse = wr.GetResponse(), fs As System.IO.FileStream = _
             New System.IO.FileStream(temp, FileMode.Create, FileAccess.Write), st As System.IO.Stream = res.GetResponseStream()
-            Dim rSize As Integer
+                Dim rSize As Integer
 
-            Do
-                Dim readBuff As Byte() = New Byte(BUFF_SIZE - 1) {}
-                ' Reads until Read returns 0, writing only the bytes actually received in each
-                ' chunk.
-                rSize = st.Read(readBuff, 0, BUFF_SIZE)
-                If rSize > 0 Then
-                    fs.Write(readBuff, 0, rSize)
-                End If
-            Loop While Not rSize = 0
-
-            st.Close()
-            fs.Close()
-            st.Dispose()
-            fs.Dispose()
+                Do
+                    Dim readBuff As Byte() = New Byte(BUFF_SIZE - 1) {}
+                    ' Reads until Read returns 0, writing only the bytes actually received in
+                    ' each chunk.
+                    rSize = st.Read(readBuff, 0, BUFF_SIZE)
+                    If rSize > 0 Then
+                        fs.Write(readBuff, 0, rSize)
+                    End If
+                Loop While Not rSize = 0
             End Using
         Catch ex As Exception
             ' Returns False with the message in ErrMsg.
-            ErrMsg = ex.Message.ToString
+            ErrMsg = ex.Message
             Return False
         End Try
         Return True
