@@ -82,7 +82,6 @@ Partial Public Class CPDFdump_iTextSharp
         ' Stride is rounded up to a multiple of 4. A width of 101 gives 303 bytes padded to 304,
         ' so rows are addressed with iStride rather than width*3.
         Dim iStride As Integer = bitDat.Stride  '24bitは3倍の幅
-        Dim BytePP As Integer = CInt(iStride / bitDat.Width)
         Dim Bytes As Integer = bitDat.Height * bitDat.Stride
         Dim col(Bytes - 1) As Byte
         Dim x, y, loc As Integer, PX As Integer
@@ -117,7 +116,6 @@ Partial Public Class CPDFdump_iTextSharp
                 Dim maxsrc As Byte = CByte(Math.Pow(2, depth) - 1)
                 Dim magnification As Integer = CInt(256 / Math.Pow(2, depth))
                 Dim maxbmp As Byte = CByte(Math.Pow(2, depth) - 1)
-                Dim stride As Integer = CInt(width * 24 / 8)
                 imgindex = 0
                 i = 0
                 loc = 0
@@ -235,7 +233,7 @@ Partial Public Class CPDFdump_iTextSharp
             ' Reopens only for a different file or when no reader is held. The returned list is
             ' not needed, only the shared reader LoadPDF leaves open.
             If CPDFdump_iTextSharp_filename <> ArchiveFile Or CPDFdump_iTextSharp_reader Is Nothing Then
-                Dim imgList As ArrayList = LoadPDF(ArchiveFile)
+                LoadPDF(ArchiveFile)
             End If
             ' The leading "I" is dropped. SFile(0) is the page and SFile(4) is the rotation
             ' recorded by LoadPDF.
