@@ -1390,7 +1390,7 @@ ErrorExit:
 
                 End If
             Catch ex As Exception
-                Dim s As String = "!!リネームに失敗しました!!" & vbCrLf & ex.Message.ToString
+                Dim s As String = "!!リネームに失敗しました!!" & vbCrLf & ex.Message
                 If bBatch Then
                     Console.WriteLine(s)
                 Else
@@ -1422,7 +1422,7 @@ ErrorExit:
                 zip.Save(zipfile)
             End Using
         Catch ex As Exception
-            Dim s As String = "ZIP圧縮に失敗しました。" & vbCrLf & ex.Message.ToString
+            Dim s As String = "ZIP圧縮に失敗しました。" & vbCrLf & ex.Message
             If bBatch Then
                 Console.WriteLine(s)
             Else
@@ -1460,7 +1460,7 @@ ErrorExit:
     ''' </summary>
     Private Function GetTitleNum(ByVal text As String, ByVal bWide As Boolean, ByVal fmt As String) As String
         '/*** "巻"で区切って処理する場合
-        If 1 And text.Contains("巻") Then
+        If text.Contains("巻") Then
             Dim EachChar As String
             Dim aar() As String = text.Split("巻")
 
@@ -1902,7 +1902,7 @@ NOT_KAKKO:
                 Try
                     ' The call only checks that the archive library for this mode can be loaded;
                     ' the returned version is not used.
-                    Dim arcVer As Int16 = Arc.GetVersion(FileReadMode)
+                    Arc.GetVersion(FileReadMode)
                 Catch ex As Exception
                     Dim s As String = DLLName & "にアクセス出来ないため、画像を解凍できませんでした。" & vbCrLf & "以下のサイトから入手して下さい。" & vbCrLf & "http://www.madobe.net/archiver/index.html"
                     If bBatch = True Then
@@ -2220,7 +2220,6 @@ NOT_KAKKO:
                 Case Else
                     Continue For
             End Select
-            Dim a() As String = retStr.Split("/")
             AddGrid(dbDir, retStr, dbINDIVIDUALINFO.dwOriginalSize, "", bPdf)
         Next
 
