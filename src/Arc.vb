@@ -15,8 +15,7 @@ Public Class Arc
     Public Const Zip32 As String = "ZIP32.DLL"
 
     ''' <summary>
-    ''' INDIVIDUALINFO.szFileName uses the same 512, plus one for the terminator, written there as a
-    ''' literal.
+    ''' INDIVIDUALINFO.szFileName holds this many characters plus one for the terminator.
     ''' </summary>
     Public Const FNAME_MAX32 As UShort = 512
 
@@ -64,7 +63,7 @@ Public Class Arc
         Dim wRatio As UShort
         Dim wDate As UShort
         Dim wTime As UShort
-        <Runtime.InteropServices.MarshalAs(Runtime.InteropServices.UnmanagedType.ByValTStr, SizeConst:=512 + 1)> Dim szFileName As String
+        <Runtime.InteropServices.MarshalAs(Runtime.InteropServices.UnmanagedType.ByValTStr, SizeConst:=FNAME_MAX32 + 1)> Dim szFileName As String
         <Runtime.InteropServices.MarshalAs(Runtime.InteropServices.UnmanagedType.ByValTStr, SizeConst:=3)> Dim dummy1 As String
         <Runtime.InteropServices.MarshalAs(Runtime.InteropServices.UnmanagedType.ByValTStr, SizeConst:=8)> Dim szAttribute As String
         <Runtime.InteropServices.MarshalAs(Runtime.InteropServices.UnmanagedType.ByValTStr, SizeConst:=8)> Dim szMode As String

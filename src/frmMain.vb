@@ -2230,8 +2230,7 @@ NOT_KAKKO:
     Function MakeGrid() As DataTable
         Dim tbl As New DataTable("InputData")
 
-        ' The column order must match the CELL_ constants and the indexes used in SetTable and
-        ' SetTableTitle: 1 is File and 7 is SortFile.
+        ' The column order must match the CELL_ constants.
         tbl.Columns.Add("Fig", Type.GetType("System.Boolean"))
         tbl.Columns.Add("File", Type.GetType("System.String"))
         tbl.Columns.Add("TOC", Type.GetType("System.String"))
@@ -2283,7 +2282,7 @@ NOT_KAKKO:
         Dim maxNum() As Integer = {0}
         Dim mNum() As Integer
         For Each dbItem As DataRow In tbl.Rows
-            mNum = GetNumKeta(dbItem(1))
+            mNum = GetNumKeta(dbItem(CELL_FILE))
             If maxNum.Length < mNum.Length Then
                 ReDim Preserve maxNum(mNum.Length - 1)
             End If
@@ -2293,7 +2292,7 @@ NOT_KAKKO:
         Next
 
         For Each dbItem As DataRow In tbl.Rows
-            dbItem(7) = GetSortedNumString(dbItem(1), maxNum)
+            dbItem(CELL_SORTFILE) = GetSortedNumString(dbItem(CELL_FILE), maxNum)
         Next
 
         With grid
@@ -2340,26 +2339,26 @@ NOT_KAKKO:
     Private Sub SetTableTitle(ByRef grid As DataGridView)
         With grid
             If EN Then
-                .Columns(0).HeaderText = "Fig"
-                .Columns(1).HeaderText = "File"
-                .Columns(2).HeaderText = "TOC"
-                .Columns(3).HeaderText = "Path"
-                .Columns(4).HeaderText = "Size"
-                .Columns(5).HeaderText = "Aozora figure"
-                .Columns(6).HeaderText = "Rotate"
+                .Columns(CELL_PIC).HeaderText = "Fig"
+                .Columns(CELL_FILE).HeaderText = "File"
+                .Columns(CELL_MEMO).HeaderText = "TOC"
+                .Columns(CELL_PATH).HeaderText = "Path"
+                .Columns(CELL_SIZE).HeaderText = "Size"
+                .Columns(CELL_FIGPATH).HeaderText = "Aozora figure"
+                .Columns(CELL_ROTATE).HeaderText = "Rotate"
             Else
-                .Columns(0).HeaderText = "絵"
-                .Columns(1).HeaderText = "ファイル"
-                .Columns(2).HeaderText = "目次"
-                .Columns(3).HeaderText = "パス"
-                .Columns(4).HeaderText = "サイズ"
-                .Columns(5).HeaderText = "青空挿絵"
-                .Columns(6).HeaderText = "回転"
+                .Columns(CELL_PIC).HeaderText = "絵"
+                .Columns(CELL_FILE).HeaderText = "ファイル"
+                .Columns(CELL_MEMO).HeaderText = "目次"
+                .Columns(CELL_PATH).HeaderText = "パス"
+                .Columns(CELL_SIZE).HeaderText = "サイズ"
+                .Columns(CELL_FIGPATH).HeaderText = "青空挿絵"
+                .Columns(CELL_ROTATE).HeaderText = "回転"
             End If
-            .Columns(4).DefaultCellStyle.Alignment = DataGridViewContentAlignment.MiddleRight
-            .Columns(6).DefaultCellStyle.Alignment = DataGridViewContentAlignment.MiddleRight
-            .Columns(7).HeaderText = "SortFile"
-            .Columns(7).Visible = False
+            .Columns(CELL_SIZE).DefaultCellStyle.Alignment = DataGridViewContentAlignment.MiddleRight
+            .Columns(CELL_ROTATE).DefaultCellStyle.Alignment = DataGridViewContentAlignment.MiddleRight
+            .Columns(CELL_SORTFILE).HeaderText = "SortFile"
+            .Columns(CELL_SORTFILE).Visible = False
         End With
     End Sub
 
